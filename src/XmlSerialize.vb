@@ -61,9 +61,12 @@ Public Class XmlSerialize
 		fs = New FileStream(FilePath, FileMode.Open)
 		' The caller's variable is replaced by a new object rather than filled in. Elements
 		' missing from the file leave their fields at 0.
-		us = CType(xmlS.Deserialize(fs), UserSetting)
-		'後処理
-		fs.Close()
+		Try
+			us = CType(xmlS.Deserialize(fs), UserSetting)
+		Finally
+			'後処理
+			fs.Close()
+		End Try
 
 	End Sub
 
@@ -94,9 +97,12 @@ Public Class XmlSerialize
 		xmlS = New XmlSerializer(GetType(SaveData))
 		Dim fs As FileStream
 		fs = New FileStream(FilePath, FileMode.Open)
-		sd = CType(xmlS.Deserialize(fs), SaveData)
-		'後処理
-		fs.Close()
+		Try
+			sd = CType(xmlS.Deserialize(fs), SaveData)
+		Finally
+			'後処理
+			fs.Close()
+		End Try
 
 	End Sub
 

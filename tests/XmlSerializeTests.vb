@@ -41,7 +41,7 @@ Public Class XmlSerializeTests
 		Assert.Equal(5, us.MsgSpeed)
 	End Sub
 
-	''' <summary>読込の失敗：ファイルなし、別の種類のファイル</summary>
+	''' <summary>読込の失敗：ファイルなし、別の種類のファイル（失敗後もファイルは閉じられる）</summary>
 	<Fact>
 	Public Sub LoadingFails()
 		Dim us As UserSetting = Nothing
@@ -50,6 +50,11 @@ Public Class XmlSerializeTests
 		XmlSerialize.U_Serialize(FilePath, New UserSetting)
 		Dim sd As SaveData = Nothing
 		Assert.Throws(Of InvalidOperationException)(Sub() XmlSerialize.S_DeSerialize(FilePath, sd))
+		' 読込に失敗してもファイルは閉じられる（他から排他で開ける）
+		File.Open(FilePath, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+		XmlSerialize.S_Serialize(FilePath, New SaveData)
+		Assert.Throws(Of InvalidOperationException)(Sub() XmlSerialize.U_DeSerialize(FilePath, us))
+		File.Open(FilePath, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
 	End Sub
 
 End Class
